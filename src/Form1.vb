@@ -12,11 +12,12 @@ Public Class Form1
     Private Sub LoadFiles()
         lstFiles.Items.Clear()
         Dim d As New System.IO.DirectoryInfo(TextBox1.Text)
+        folderSource = TextBox1.Text & IO.Path.DirectorySeparatorChar
         Dim FileList As System.IO.FileInfo() = d.GetFiles("*.*", System.IO.SearchOption.AllDirectories)
         For Each f As System.IO.FileInfo In FileList
             ' Entries are relative names. With folder C:\src, the file C:\src\bin\a.dll is listed
             ' as bin\a.dll.
-            lstFiles.Items.Add(f.FullName.Replace(TextBox1.Text & "\", ""))
+            lstFiles.Items.Add(f.FullName.Replace(folderSource, ""))
         Next
     End Sub
     Private Sub cmdTaoFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdTaoFile.Click
@@ -55,7 +56,7 @@ Public Class Form1
 
                 Dim sb As New System.Text.StringBuilder
                 For Each b As Byte In hash
-                    sb.Append(String.Format("{0:X1}", b))
+                    sb.Append(String.Format("{0:X2}", b))
                 Next
 
                 Dim fi As New System.IO.FileInfo(folderSource & f.ToString)

@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Reflection
-Imports System.Security.Cryptography
 Imports System.Windows.Forms
 Imports System.Xml
 Imports CREATE_XML_UPDATE

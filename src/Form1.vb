@@ -29,17 +29,18 @@ Public Class Form1
             MessageBox.Show("Chưa chọn thư mục")
             Exit Sub
         End If
-        ' Reloading here makes the manifest match the folder's current contents, not the list
-        ' shown earlier.
-        LoadFiles()
-        If (lstFiles.Items.Count = 0) Then
-            MessageBox.Show("Danh sách file rỗng")
-            Exit Sub
-        End If
-
+        Dim xmlWriter As Xml.XmlTextWriter = Nothing
         Try
+            ' Reloading here makes the manifest match the folder's current contents, not the list
+            ' shown earlier.
+            LoadFiles()
+            If (lstFiles.Items.Count = 0) Then
+                MessageBox.Show("Danh sách file rỗng")
+                Exit Sub
+            End If
+
             ' Overwrites any existing update.xml beside the executable.
-            Dim xmlWriter As New Xml.XmlTextWriter(Application.StartupPath & "\update.xml", System.Text.Encoding.UTF8)
+            xmlWriter = New Xml.XmlTextWriter(Application.StartupPath & "\update.xml", System.Text.Encoding.UTF8)
             xmlWriter.Formatting = Xml.Formatting.Indented
             ' Writes the XML declaration by hand, so it must come before the root element.
             xmlWriter.WriteProcessingInstruction("xml", "version='1.0' encoding='UTF-8'")
@@ -88,6 +89,7 @@ Public Class Form1
             xmlWriter.Close()
 
         Catch ex As Exception
+            If xmlWriter IsNot Nothing Then xmlWriter.Close()
             MessageBox.Show(ex.Message)
         End Try
     End Sub

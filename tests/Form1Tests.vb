@@ -138,11 +138,18 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub CreateXmlWithoutALinkSaysSoAndWritesNothing()
+    Public Sub CreateXmlWithoutALinkOrWithAMissingFolderSaysSoAndWritesNothing()
         Using form = Shown()
             form.Controls("TextBox1").Text = Application.StartupPath
             Click(form.Controls("cmdTaoFile"))
             Assert.Equal({"Chưa nhập đường dẫn update"}, answered)
+
+            ' A folder restored from config.xml may since have gone.
+            form.Controls("txtURL").Text = Link
+            form.Controls("TextBox1").Text = source
+            Click(form.Controls("cmdTaoFile"))
+            Assert.Equal(2, answered.Count)
+            Assert.Contains(Path.GetFileName(source), answered(1))
         End Using
         Assert.False(File.Exists(updateXml))
     End Sub

@@ -1,6 +1,6 @@
 Public Class Form1
     Dim folderSource As String = "SOURCE\"
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdChonFiles.Click
+    Private Sub cmdChonFiles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdChonFiles.Click
         Dim f As New FolderBrowserDialog()
         f.SelectedPath = Application.StartupPath()
         Dim r As DialogResult = f.ShowDialog()

@@ -28,7 +28,7 @@ Partial Class Form1
         Me.cmdTaoFile = New System.Windows.Forms.Button
         Me.Label1 = New System.Windows.Forms.Label
         Me.txtURL = New System.Windows.Forms.TextBox
-        Me.TextBox1 = New System.Windows.Forms.TextBox
+        Me.txtFolder = New System.Windows.Forms.TextBox
         Me.SuspendLayout()
         '
         'cmdChonFiles
@@ -82,20 +82,20 @@ Partial Class Form1
         Me.txtURL.Size = New System.Drawing.Size(633, 20)
         Me.txtURL.TabIndex = 5
         '
-        'TextBox1
+        'txtFolder
         '
-        Me.TextBox1.Location = New System.Drawing.Point(185, 39)
-        Me.TextBox1.Name = "TextBox1"
-        Me.TextBox1.ReadOnly = True
-        Me.TextBox1.Size = New System.Drawing.Size(544, 20)
-        Me.TextBox1.TabIndex = 8
+        Me.txtFolder.Location = New System.Drawing.Point(185, 39)
+        Me.txtFolder.Name = "txtFolder"
+        Me.txtFolder.ReadOnly = True
+        Me.txtFolder.Size = New System.Drawing.Size(544, 20)
+        Me.txtFolder.TabIndex = 8
         '
         'Form1
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(741, 441)
-        Me.Controls.Add(Me.TextBox1)
+        Me.Controls.Add(Me.txtFolder)
         Me.Controls.Add(Me.cmdTaoFile)
         Me.Controls.Add(Me.lstFiles)
         Me.Controls.Add(Me.txtURL)
@@ -115,6 +115,6 @@ Partial Class Form1
     Friend WithEvents cmdTaoFile As System.Windows.Forms.Button
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents txtURL As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents txtFolder As System.Windows.Forms.TextBox
 
 End Class

@@ -5,14 +5,14 @@ Public Class Form1
         f.SelectedPath = Application.StartupPath()
         Dim r As DialogResult = f.ShowDialog()
         If (r = DialogResult.OK) Then
-            TextBox1.Text = f.SelectedPath
+            txtFolder.Text = f.SelectedPath
             LoadFiles()
         End If
     End Sub
     Private Sub LoadFiles()
         lstFiles.Items.Clear()
-        Dim d As New System.IO.DirectoryInfo(TextBox1.Text)
-        folderSource = TextBox1.Text & IO.Path.DirectorySeparatorChar
+        Dim d As New System.IO.DirectoryInfo(txtFolder.Text)
+        folderSource = txtFolder.Text & IO.Path.DirectorySeparatorChar
         Dim FileList As System.IO.FileInfo() = d.GetFiles("*.*", System.IO.SearchOption.AllDirectories)
         For Each f As System.IO.FileInfo In FileList
             ' Entries are relative names. With folder C:\src, the file C:\src\bin\a.dll is listed
@@ -25,7 +25,7 @@ Public Class Form1
             MessageBox.Show("Chưa nhập đường dẫn update")
             Exit Sub
         End If
-        If (TextBox1.Text.Trim = "") Then
+        If (txtFolder.Text.Trim = "") Then
             MessageBox.Show("Chưa chọn thư mục")
             Exit Sub
         End If
@@ -84,7 +84,7 @@ Public Class Form1
             xmlWriter.WriteStartElement("Config")
 
             xmlWriter.WriteElementString("Url", txtURL.Text.Trim)
-            xmlWriter.WriteElementString("FolderPath", TextBox1.Text.Trim)
+            xmlWriter.WriteElementString("FolderPath", txtFolder.Text.Trim)
             xmlWriter.WriteEndElement()
             xmlWriter.Close()
 
@@ -105,7 +105,7 @@ Public Class Form1
             xml.Load(Application.StartupPath & "\config.xml")
             txtURL.Text = xml.DocumentElement.SelectSingleNode("Url").InnerText
             ' If FolderPath is absent, the link read above is still kept.
-            TextBox1.Text = xml.DocumentElement.SelectSingleNode("FolderPath").InnerText
+            txtFolder.Text = xml.DocumentElement.SelectSingleNode("FolderPath").InnerText
         Catch ex As Exception
         End Try
     End Sub

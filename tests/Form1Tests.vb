@@ -75,23 +75,23 @@ Public Class Form1Tests
         File.WriteAllText(configXml, "<Config><Url>" & Link & "</Url><FolderPath>/data/src</FolderPath></Config>")
         Using form = Shown()
             Assert.Equal(Link, form.Controls("txtURL").Text)
-            Assert.Equal("/data/src", form.Controls("TextBox1").Text)
+            Assert.Equal("/data/src", form.Controls("txtFolder").Text)
         End Using
 
         File.WriteAllText(configXml, "not xml")
         Using form As New Form1()
             form.Controls("txtURL").Text = "link"
-            form.Controls("TextBox1").Text = "folder"
+            form.Controls("txtFolder").Text = "folder"
             form.Show()
             Assert.Equal("link", form.Controls("txtURL").Text)
-            Assert.Equal("folder", form.Controls("TextBox1").Text)
+            Assert.Equal("folder", form.Controls("txtFolder").Text)
         End Using
 
         ' Without FolderPath, the link read before it stays.
         File.WriteAllText(configXml, "<Config><Url>" & Link & "</Url></Config>")
         Using form = Shown()
             Assert.Equal(Link, form.Controls("txtURL").Text)
-            Assert.Equal("", form.Controls("TextBox1").Text)
+            Assert.Equal("", form.Controls("txtFolder").Text)
         End Using
     End Sub
 
@@ -100,7 +100,7 @@ Public Class Form1Tests
         Using form = Shown()
             Click(form.Controls("cmdChonFiles"))
             Dim items = CType(form.Controls("lstFiles"), ListBox).Items.Cast(Of String)().ToList()
-            Assert.Equal(Application.StartupPath, form.Controls("TextBox1").Text)
+            Assert.Equal(Application.StartupPath, form.Controls("txtFolder").Text)
             Assert.Contains("CREATEXMLUPDATE.exe", items)
             Assert.DoesNotContain(items, Function(item) item.StartsWith(Application.StartupPath))
         End Using
@@ -114,7 +114,7 @@ Public Class Form1Tests
         File.WriteAllText(Path.Combine(source, "bin", "b.dll"), "library")
         Using form = Shown()
             form.Controls("txtURL").Text = Link
-            form.Controls("TextBox1").Text = source
+            form.Controls("txtFolder").Text = source
             Click(form.Controls("cmdTaoFile"))
             Assert.Equal({"Create done!"}, answered)
             Assert.Empty(CType(form.Controls("lstFiles"), ListBox).Items)
@@ -140,13 +140,13 @@ Public Class Form1Tests
     <Fact>
     Public Sub CreateXmlWithoutALinkOrWithAMissingFolderSaysSoAndWritesNothing()
         Using form = Shown()
-            form.Controls("TextBox1").Text = Application.StartupPath
+            form.Controls("txtFolder").Text = Application.StartupPath
             Click(form.Controls("cmdTaoFile"))
             Assert.Equal({"Chưa nhập đường dẫn update"}, answered)
 
             ' A folder restored from config.xml may since have gone.
             form.Controls("txtURL").Text = Link
-            form.Controls("TextBox1").Text = source
+            form.Controls("txtFolder").Text = source
             Click(form.Controls("cmdTaoFile"))
             Assert.Equal(2, answered.Count)
             Assert.Contains(Path.GetFileName(source), answered(1))
